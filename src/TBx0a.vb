@@ -20,10 +20,6 @@ Public Class TBx0a
     Private C_USE_WKigou As Boolean
     Private C_USE_WHiragana_Kanji As Boolean
     Private C_USE_SKatakana As Boolean
-    ''' <summary>
-    ''' Never assigned in New, so full-width katakana starts out disallowed, as half-width
-    ''' katakana does.
-    ''' </summary>
     Private C_USE_WKatakana As Boolean
     Private C_CHG_NumericSize As Enum_RepSize
     Private C_CHG_AlphabetSize As Enum_RepSize
@@ -83,6 +79,7 @@ Public Class TBx0a
         C_USE_SNumeric = True
         C_USE_WAlphabet = True
         C_USE_WHiragana_Kanji = True
+        C_USE_WKatakana = True
         C_USE_WKigou = True
         C_USE_WNumeric = True
 
