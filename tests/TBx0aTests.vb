@@ -1,5 +1,3 @@
-Imports TelneDex.Cmplib.TextBox.TBx0a
-
 ''' <summary>
 ''' TBx0a をホストと同じ使い方（表示したフォームの上でフォーカス移動・ValidateChildren、
 ''' または CkString）で確かめる。MsgBox と InfoFrm は DialogWatcher が閉じる。
