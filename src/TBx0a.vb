@@ -368,6 +368,11 @@ Public Class TBx0a
                     For I As Integer = 1 To RefString.Length
                         sStr = Mid(RefString, I, 1)
                         If GetValueType(sStr) = Enum_ValueType.SKatakana Then
+                            '濁点・半濁点が続くときは、２文字を１文字の全角に変換
+                            If StrConv(Mid(RefString, I, 2), vbWide).Length = 1 Then
+                                sStr = Mid(RefString, I, 2)
+                                I = I + 1
+                            End If
                             StrWork = StrWork & StrConv(sStr, vbWide)
                         Else
                             StrWork = StrWork & sStr

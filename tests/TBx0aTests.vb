@@ -62,6 +62,7 @@ Public Class TBx0aTests
     <InlineData("CHG_AlphabetSize", Enum_RepSize.ALL_Wide, "a1", "ａ1")>
     <InlineData("CHG_KatakanaSize", Enum_RepSize.ALL_Small, "ア！", "ｱ！")>
     <InlineData("CHG_KatakanaSize", Enum_RepSize.ALL_Wide, "ｱ!", "ア!")>
+    <InlineData("CHG_KatakanaSize", Enum_RepSize.ALL_Wide, "ｶﾞﾊﾟｱ", "ガパア")>
     <InlineData("CHG_KigouSize", Enum_RepSize.ALL_Small, "！ア", "!ア")>
     <InlineData("CHG_KigouSize", Enum_RepSize.ALL_Wide, "!ｱ", "！ｱ")>
     Public Sub EachChgPass_ConvertsOnlyItsKind(ByVal prop As String, ByVal size As Enum_RepSize, ByVal text As String, ByVal expected As String)
