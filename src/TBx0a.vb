@@ -93,6 +93,7 @@ Public Class TBx0a
         ' either by its timer or by its OK button.
         Dim FrmInfo As New InfoFrm
         FrmInfo.ShowDialog()
+        FrmInfo.Dispose()
 
     End Sub
 

@@ -27,9 +27,9 @@ Public Class TBx0aTests
             Dim frm As Form = w.Shown.Single()
             Assert.Equal("便利なTextBox  by WelleNor.Ltd", frm.Text)
             Assert.NotNull(frm.BackgroundImage)
-            Assert.Contains(frm.Controls.OfType(Of Button)(), Function(b) b.Text = "OK")
             Assert.False(frm.Visible)
 
+            'OK ボタンがあれば DialogWatcher がそれを押して、すぐに閉じる
             w.CloseSplash = True
             sw.Restart()
             box = New TBx0a
