@@ -538,10 +538,10 @@ Public Class TBx0a
     '文字種取得処理
     '一文字毎にデータ種別を返却する
     Private Function GetValueType(ByVal MonoString As String) As Enum_ValueType
-        ' The code treats a negative Asc value as a double-byte character. StrConv(…, 8) is
-        ' the vbNarrow conversion. Each full-width kind is therefore tested as a negative Asc
-        ' whose narrowed character falls in the matching single-byte range. Example: "１"
-        ' narrows to "1", Asc 49, which lies inside 48 to 57, so the result is WNumeric.
+        ' The code treats a negative Asc value as a double-byte character. Each full-width kind
+        ' is therefore tested as a negative Asc whose narrowed character falls in the matching
+        ' single-byte range. Example: "１" narrows to "1", Asc 49, which lies inside 48 to 57,
+        ' so the result is WNumeric.
         GetValueType = Enum_ValueType.Unknown
         ' Callers pass Mid(…, I, 1), which is always one character long. Any other length
         ' shows a box and returns Unknown. A Nothing argument throws here.
@@ -552,19 +552,19 @@ Public Class TBx0a
             Exit Function
         Else
             '漢字種別チェック
-            If Asc(MonoString) < 0 And (Asc(StrConv(MonoString, 8)) > 47 And Asc(StrConv(MonoString, 8)) < 58) Then
+            If Asc(MonoString) < 0 And (Asc(StrConv(MonoString, vbNarrow)) > 47 And Asc(StrConv(MonoString, vbNarrow)) < 58) Then
                 GetValueType = Enum_ValueType.WNumeric
             ElseIf Asc(MonoString) > 47 And Asc(MonoString) < 58 Then
                 GetValueType = Enum_ValueType.SNumeric
-            ElseIf Asc(MonoString) < 0 And (Asc(StrConv(MonoString, 8)) > 64 And Asc(StrConv(MonoString, 8)) < 91 Or Asc(StrConv(MonoString, 8)) > 96 And Asc(StrConv(MonoString, 8)) < 123) Then
+            ElseIf Asc(MonoString) < 0 And (Asc(StrConv(MonoString, vbNarrow)) > 64 And Asc(StrConv(MonoString, vbNarrow)) < 91 Or Asc(StrConv(MonoString, vbNarrow)) > 96 And Asc(StrConv(MonoString, vbNarrow)) < 123) Then
                 GetValueType = Enum_ValueType.WAlphabet
             ElseIf Asc(MonoString) > 64 And Asc(MonoString) < 91 Or Asc(MonoString) > 96 And Asc(MonoString) < 123 Then
                 GetValueType = Enum_ValueType.SAlphabet
-            ElseIf (Asc(MonoString) < 0 And ((Asc(StrConv(MonoString, 8)) > 165 And Asc(StrConv(MonoString, 8)) < 176) OrElse
-                                             (Asc(StrConv(MonoString, 8)) > 176 And Asc(StrConv(MonoString, 8)) < 222) OrElse
-                                             (Asc(StrConv(MonoString, 8)) > 160 And Asc(StrConv(MonoString, 8)) < 177) OrElse
-                                             (Asc(StrConv(MonoString, 8)) = 176) OrElse
-                                             (Asc(StrConv(MonoString, 8)) > 221 And Asc(StrConv(MonoString, 8)) < 224))) Then
+            ElseIf (Asc(MonoString) < 0 And ((Asc(StrConv(MonoString, vbNarrow)) > 165 And Asc(StrConv(MonoString, vbNarrow)) < 176) OrElse
+                                             (Asc(StrConv(MonoString, vbNarrow)) > 176 And Asc(StrConv(MonoString, vbNarrow)) < 222) OrElse
+                                             (Asc(StrConv(MonoString, vbNarrow)) > 160 And Asc(StrConv(MonoString, vbNarrow)) < 177) OrElse
+                                             (Asc(StrConv(MonoString, vbNarrow)) = 176) OrElse
+                                             (Asc(StrConv(MonoString, vbNarrow)) > 221 And Asc(StrConv(MonoString, vbNarrow)) < 224))) Then
                 ' The katakana ranges overlap and together cover 161 to 223. The symbol ranges
                 ' below stop at 160 and resume at 224, so no single-byte code is both katakana
                 ' and a symbol.
@@ -575,11 +575,11 @@ Public Class TBx0a
                    (Asc(MonoString) = 176) OrElse
                    (Asc(MonoString) > 221 And Asc(MonoString) < 224) Then
                 GetValueType = Enum_ValueType.SKatakana
-            ElseIf Asc(MonoString) < 0 And ((Asc(StrConv(MonoString, 8)) > 0 And Asc(StrConv(MonoString, 8)) < 48) OrElse
-                                            (Asc(StrConv(MonoString, 8)) > 57 And Asc(StrConv(MonoString, 8)) < 65) OrElse
-                                            (Asc(StrConv(MonoString, 8)) > 90 And Asc(StrConv(MonoString, 8)) < 97) OrElse
-                                            (Asc(StrConv(MonoString, 8)) > 122 And Asc(StrConv(MonoString, 8)) < 161) OrElse
-                                            (Asc(StrConv(MonoString, 8)) > 223)) Then
+            ElseIf Asc(MonoString) < 0 And ((Asc(StrConv(MonoString, vbNarrow)) > 0 And Asc(StrConv(MonoString, vbNarrow)) < 48) OrElse
+                                            (Asc(StrConv(MonoString, vbNarrow)) > 57 And Asc(StrConv(MonoString, vbNarrow)) < 65) OrElse
+                                            (Asc(StrConv(MonoString, vbNarrow)) > 90 And Asc(StrConv(MonoString, vbNarrow)) < 97) OrElse
+                                            (Asc(StrConv(MonoString, vbNarrow)) > 122 And Asc(StrConv(MonoString, vbNarrow)) < 161) OrElse
+                                            (Asc(StrConv(MonoString, vbNarrow)) > 223)) Then
                 GetValueType = Enum_ValueType.WKigou
             ElseIf (Asc(MonoString) > 0 And Asc(MonoString) < 48) OrElse
                    (Asc(MonoString) > 57 And Asc(MonoString) < 65) OrElse
