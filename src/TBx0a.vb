@@ -597,7 +597,7 @@ Public Class TBx0a
         End If
     End Function
     'バリデーテイング処理
-    Private Sub sCom01txt_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Validating
+    Private Sub TBx0a_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Validating
         ' An empty field always passes, even when every kind is disallowed.
         If Me.Text.Length = 0 Then
             Exit Sub        '文字列なしならEND
